@@ -130,7 +130,7 @@ Implements System.Web.SessionState.IRequiresSessionState
     End Sub
 
     Sub SetRemoteSessionLaunchParamaters(ByVal RemoteConnectionType As String, ByVal HostName As String, ByVal RemoteConnectionPortNumber As String, ByVal MyUserName As String, ByVal MyPassword As String)
-        Dim HostID As String = Session("HostID")
+        Dim HostID As String = Request.QueryString("HostID")
         Dim Title As String = Request.QueryString("Title")
         Dim AsyncParameters As String = ""
         Dim ReturnURL As String = ""

@@ -10,24 +10,6 @@ Namespace ASP
         Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
 
-        Protected WithEvents Head1 As HtmlHead
-        Protected WithEvents litHead As Literal
-        Protected WithEvents Image2 As Image
-        Protected WithEvents DescriptionLabal As Label
-        Protected WithEvents LinkPasswordTable As HtmlTable
-        Protected WithEvents Label4 As Label
-        Protected WithEvents UserName As TextBox
-        Protected WithEvents Label1 As Label
-        Protected WithEvents Password As TextBox
-        Protected WithEvents ManualCredentials As HtmlGenericControl
-        Protected WithEvents LaunchButton As LinkButton
-        Protected WithEvents CloseButton As LinkButton
-        Protected WithEvents RemoteSessionAPIKey As TextBox
-        Protected WithEvents PasswordListID As TextBox
-        Protected WithEvents PasswordID As TextBox
-        Protected WithEvents TreePathUserName As TextBox
-        Protected WithEvents form1 As HtmlForm
-
         <DebuggerNonUserCode()>
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/remotesessionlauncher/manuallaunch.aspx"
@@ -507,13 +489,11 @@ Namespace ASP
             ' The string-resource pointer must be set before the control tree is built. The
             ' resource-based literals in the head read their text from this pointer by offset.
             Me.SetStringResourcePointer(__stringResource, 0)
-            ' The control tree is built before file dependencies are added and before request
-            ' validation is switched off.
+            ' The control tree is built before file dependencies are added. Request validation is
+            ' off for this page in web.config, so posted text that looks like markup is not
+            ' rejected before page code sees it.
             __BuildControlTree(Me)
             AddWrappedFileDependencies(__fileDependencies)
-            ' Request validation is off for this page, so posted text that looks like markup is
-            ' not rejected before page code sees it.
-            Me.ValidateRequestMode = System.Web.UI.ValidateRequestMode.Disabled
         End Sub
 
         <DebuggerNonUserCode()>
