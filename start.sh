@@ -34,5 +34,5 @@ CONF
 fastcgi-mono-server4 /applications=/:"$SITE"/ /socket=tcp:127.0.0.1:$((PORT + 1000)) > "$RUN/fastcgi.log" 2>&1 &
 echo $! > "$RUN/fastcgi.pid"
 nginx -c "$RUN/nginx.conf" -p "$RUN" -e "$RUN/nginx.log"
-for i in $(seq 120); do curl -s -o /dev/null "http://127.0.0.1:$PORT/signin.aspx" && break; sleep 1; done
+for i in $(seq 120); do curl -sf -o /dev/null "http://127.0.0.1:$PORT/signin.aspx" && break; sleep 1; done
 echo "Serving http://127.0.0.1:$PORT/remotesessionlauncher/manuallaunch.aspx"

@@ -146,7 +146,7 @@ Implements System.Web.SessionState.IRequiresSessionState
             MyPassword = MyPassword.Replace("\", "\\")
             MyPassword = MyPassword.Replace(ControlChars.Quote, "\" & ControlChars.Quote)
 
-            NameValueCollectionJSONString = "{ ""gateway"": """ & HttpContext.Current.Session("GatewayURL") & """, ""server"": """ & HostName & """, ""port"": """ & RemoteConnectionPortNumber & """, ""user"": """ & MyUserName & """, ""pwd"": """ & MyPassword & """, ""mapClipboard"": ""on"", ""mapDisk"": ""on"", ""sessionRecord"": """ & RecordSessionsString & """, ""passwordstateURL"": """ & Passwordstate.Common.GetSiteBaseURL & """ }"
+            NameValueCollectionJSONString = "{ ""gateway"": """ & HttpContext.Current.Session("GatewayURL") & """, ""server"": """ & HttpUtility.JavaScriptStringEncode(HostName) & """, ""port"": """ & HttpUtility.JavaScriptStringEncode(RemoteConnectionPortNumber) & """, ""user"": """ & MyUserName.Replace(ControlChars.Quote, "\" & ControlChars.Quote) & """, ""pwd"": """ & MyPassword & """, ""mapClipboard"": ""on"", ""mapDisk"": ""on"", ""sessionRecord"": """ & RecordSessionsString & """, ""passwordstateURL"": """ & Passwordstate.Common.GetSiteBaseURL & """ }"
         End If
 
         If RemoteConnectionType = "SSH" Then
@@ -156,15 +156,15 @@ Implements System.Web.SessionState.IRequiresSessionState
             MyPassword = MyPassword.Replace(ControlChars.Quote, "\" & ControlChars.Quote)
             MyPassword = HttpUtility.UrlEncode(MyPassword)
 
-            RemoteConnectionParameters = "server=" & HostName & "&port=" & RemoteConnectionPortNumber & "&user=" & MyUserName & "&pwd=" & MyPassword & "&fontSize=13&terminalType=xterm&mapClipboard=on&sessionRecord=" & RecordSessionsString
+            RemoteConnectionParameters = "server=" & HttpUtility.JavaScriptStringEncode(HostName) & "&port=" & HttpUtility.JavaScriptStringEncode(RemoteConnectionPortNumber) & "&user=" & MyUserName.Replace(ControlChars.Quote, "\" & ControlChars.Quote) & "&pwd=" & MyPassword & "&fontSize=13&terminalType=xterm&mapClipboard=on&sessionRecord=" & RecordSessionsString
 
-            NameValueCollectionJSONString = "{ ""gateway"":   """ & HttpContext.Current.Session("GatewayURL") & """, ""server"": """ & HostName & """, ""sshconnectionstring"": """ & RemoteConnectionParameters & """, ""passwordstateURL"": """ & Passwordstate.Common.GetSiteBaseURL & """ }"
+            NameValueCollectionJSONString = "{ ""gateway"":   """ & HttpContext.Current.Session("GatewayURL") & """, ""server"": """ & HttpUtility.JavaScriptStringEncode(HostName) & """, ""sshconnectionstring"": """ & RemoteConnectionParameters & """, ""passwordstateURL"": """ & Passwordstate.Common.GetSiteBaseURL & """ }"
         End If
 
         If Title <> "" Then
-            Comment = HttpContext.Current.Session("FirstName") & " " & HttpContext.Current.Session("Surname") & " (" & HttpContext.Current.Session("UserID") & ") initiated a Remote Session connection to Host '" & HostName & "' (" & Title & ") using the manual credentials of '" & MyUserName & "'."
+            Comment = HttpContext.Current.Session("FirstName") & " " & HttpContext.Current.Session("Surname") & " (" & HttpContext.Current.Session("UserID") & ") initiated a Remote Session connection to Host '" & HostName & "' (" & Title & ") using the manual credentials of '" & MyUserName.Replace("\\", "\") & "'."
         Else
-            Comment = HttpContext.Current.Session("FirstName") & " " & HttpContext.Current.Session("Surname") & " (" & HttpContext.Current.Session("UserID") & ") initiated a Remote Session connection to Host '" & HostName & "' using the manual credentials of '" & MyUserName & "'."
+            Comment = HttpContext.Current.Session("FirstName") & " " & HttpContext.Current.Session("Surname") & " (" & HttpContext.Current.Session("UserID") & ") initiated a Remote Session connection to Host '" & HostName & "' using the manual credentials of '" & MyUserName.Replace("\\", "\") & "'."
         End If
         Passwordstate.Audit.AddHostAuditing("Remote Session Connection", Comment, Nothing, Nothing, HostID)
 

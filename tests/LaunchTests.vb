@@ -94,9 +94,15 @@ Public Class LaunchTests
     <InlineData("RDP")>
     <InlineData("SSH")>
     Public Sub BrowserBasedLaunchClosesTheDialogAuditsAndRecords(connectionType As String)
-        Dim html As String = Launch(Browser.SignedIn("jsmith"), "&BrowserBased=True&HostID=web-" & connectionType & "&RemoteConnectionType=" & connectionType, "UserName=admin", "Password=pw")
+        Dim browser As Browser = Browser.SignedIn("jsmith")
+        Dim html As String = Launch(browser, "&BrowserBased=True&HostID=web-" & connectionType & "&RemoteConnectionType=" & connectionType, "UserName=ad""min", "Password=pw")
         Assert.Contains("Close_WebWindow();", html)
-        Assert.Equal(1L, Site.Query("SELECT COUNT(*) FROM HostAuditing WHERE HostID = 'web-" & connectionType & "'"))
+        ' The gateway's JSON document holds the account as it was typed.
+        Dim hex As String = browser.Send("/launchparameters.axd")
+        Dim parameters = New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, String))(Decrypt(Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray()))
+        Assert.Equal("web01", parameters("server"))
+        Assert.Contains(If(connectionType = "RDP", "web01\ad""min", "&user=ad""min&"), parameters(If(connectionType = "RDP", "user", "sshconnectionstring")))
+        Assert.Equal(1L, Site.Query("SELECT COUNT(*) FROM HostAuditing WHERE HostID = 'web-" & connectionType & "' AND Description LIKE '%''" & If(connectionType = "RDP", "web01\", "") & "ad""min''.'"))
         Assert.Equal(1L, Site.Query("SELECT COUNT(*) FROM SessionRecordings WHERE HostName = 'web01' AND UserID = 'jsmith' AND ConnectionType = '" & connectionType & "'"))
     End Sub
 
@@ -106,15 +112,19 @@ Public Class LaunchTests
         Dim webConfig As String = Path.Combine(Site.Folder, "web.config")
         Dim domain As AppDomain = AppDomain.CreateDomain("site", Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = webConfig})
         domain.DoCallBack(AddressOf EncryptInDomain)
-        Dim output As Byte() = CType(domain.GetData("output"), Byte())
+        Assert.Equal("launch parameters", Decrypt(CType(domain.GetData("output"), Byte())))
+    End Sub
+
+    ' AES output, its IV leading, decrypted with the key of web.config.
+    Private Function Decrypt(output As Byte()) As String
         Using cipher As Aes = Aes.Create()
-            cipher.Key = Convert.FromBase64String(XDocument.Load(webConfig).Descendants("add").First(Function(setting) setting.@key = "AESKey").@value)
+            cipher.Key = Convert.FromBase64String(XDocument.Load(Path.Combine(Site.Folder, "web.config")).Descendants("add").First(Function(setting) setting.@key = "AESKey").@value)
             cipher.IV = output.Take(16).ToArray()
             Using decryptor As ICryptoTransform = cipher.CreateDecryptor()
-                Assert.Equal("launch parameters", Encoding.UTF8.GetString(decryptor.TransformFinalBlock(output, 16, output.Length - 16)))
+                Return Encoding.UTF8.GetString(decryptor.TransformFinalBlock(output, 16, output.Length - 16))
             End Using
         End Using
-    End Sub
+    End Function
 
     Private Shared Sub EncryptInDomain()
         AppDomain.CurrentDomain.SetData("output", Passwordstate.Crypto.AES_Encrypt("launch parameters"))

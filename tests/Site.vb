@@ -1,5 +1,5 @@
 ' The site served by its real host (start.sh: fastcgi-mono-server4 behind nginx) from a copy of
-' the built site with a database of its own, holding the tests' data.
+' the built site with a database of its own, holding the tests' data, and with LaunchParameters.
 Public Class Site
     Implements IDisposable
 
@@ -18,7 +18,9 @@ Public Class Site
         For Each name As String In Directory.GetFiles(Path.Combine(source, "bin"))
             File.Copy(name, Path.Combine(Folder, "bin", Path.GetFileName(name)))
         Next
-        File.Copy(Path.Combine(source, "web.config"), Path.Combine(Folder, "web.config"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Tests.dll"), Path.Combine(Folder, "bin", "Tests.dll"))
+        File.WriteAllText(Path.Combine(Folder, "web.config"), File.ReadAllText(Path.Combine(source, "web.config")).Replace("</httpHandlers>",
+            "<add verb=""*"" path=""launchparameters.axd"" type=""LaunchParameters, Tests"" /></httpHandlers>"))
         File.Copy(Path.Combine(source, "App_Data", "schema.sql"), Path.Combine(Folder, "App_Data", "schema.sql"))
         Dim start As New ProcessStartInfo("bash", "start.sh " & Port & " " & Folder) With {.WorkingDirectory = root, .UseShellExecute = False}
         start.EnvironmentVariables("NO_BUILD") = "1"
@@ -44,6 +46,22 @@ Public Class Site
         Dim pids As String = String.Join(" ", Directory.GetFiles(Path.Combine(Folder, "run"), "*.pid").Select(Function(name) File.ReadAllText(name).Trim()))
         Process.Start("kill", pids).WaitForExit()
         Directory.Delete(Folder, True)
+    End Sub
+
+End Class
+
+' Hands the browser-based launch parameters in the session back, as the web gateway reads them.
+Public Class LaunchParameters
+    Implements System.Web.IHttpHandler, System.Web.SessionState.IRequiresSessionState
+
+    Public ReadOnly Property IsReusable As Boolean Implements System.Web.IHttpHandler.IsReusable
+        Get
+            Return False
+        End Get
+    End Property
+
+    Public Sub ProcessRequest(context As System.Web.HttpContext) Implements System.Web.IHttpHandler.ProcessRequest
+        context.Response.Write(context.Session("WRSL_P2"))
     End Sub
 
 End Class
