@@ -18,13 +18,16 @@ Public Class LaunchTests
     Private Shared Function LaunchedConnection(page As String, key As String) As String
         Dim url As Match = Regex.Match(page, "openConnection\('psrsl://([0-9A-F]+):[0-9A-F]+:[0-9A-F]+','800','600','10','20'\);")
         Assert.True(url.Success, page)
-        Dim hex As String = url.Groups(1).Value
         Dim keyBytes As Byte() = Encoding.UTF8.GetBytes(key)
-        Dim bytes(hex.Length \ 2 - 1) As Byte
+        Dim bytes As Byte() = FromHex(url.Groups(1).Value)
         For i As Integer = 0 To bytes.Length - 1
-            bytes(i) = Convert.ToByte(hex.Substring(i * 2, 2), 16) Xor keyBytes(i Mod keyBytes.Length)
+            bytes(i) = bytes(i) Xor keyBytes(i Mod keyBytes.Length)
         Next
         Return Encoding.UTF8.GetString(bytes)
+    End Function
+
+    Private Shared Function FromHex(hex As String) As Byte()
+        Return Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray()
     End Function
 
     <Fact>
@@ -98,8 +101,7 @@ Public Class LaunchTests
         Dim html As String = Launch(browser, "&BrowserBased=True&HostID=web-" & connectionType & "&RemoteConnectionType=" & connectionType, "UserName=ad""min", "Password=pw")
         Assert.Contains("Close_WebWindow();", html)
         ' The gateway's JSON document holds the account as it was typed.
-        Dim hex As String = browser.Send("/launchparameters.axd")
-        Dim parameters = New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, String))(Decrypt(Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray()))
+        Dim parameters = New JavaScriptSerializer().Deserialize(Of Dictionary(Of String, String))(Decrypt(FromHex(browser.Send("/launchparameters.axd"))))
         Assert.Equal("web01", parameters("server"))
         Assert.Contains(If(connectionType = "RDP", "web01\ad""min", "&user=ad""min&"), parameters(If(connectionType = "RDP", "user", "sshconnectionstring")))
         Assert.Equal(1L, Site.Query("SELECT COUNT(*) FROM HostAuditing WHERE HostID = 'web-" & connectionType & "' AND Description LIKE '%''" & If(connectionType = "RDP", "web01\", "") & "ad""min''.'"))
