@@ -44,7 +44,7 @@ Implements System.Web.SessionState.IRequiresSessionState
 
     Protected Sub LaunchButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LaunchButton.Click
 
-        Dim MyPasswordID As String = PasswordID.Text.ToString()
+        Dim MyPasswordID As String = PasswordID.Text
         Dim MyPassword As String = ""
 
         If (MyPasswordID = "0" Or MyPasswordID = "") And (UserName.Text = "" Or Password.Text = "") Then
@@ -71,14 +71,14 @@ Implements System.Web.SessionState.IRequiresSessionState
 
             'NOTE: Method only supports Password based Authentication sessions
             If RemoteConnectionType = "RDP" Then
-                If Not HostUsername.ToString().Contains("\") Then HostUsername = HostName & "\" & HostUsername
+                If Not HostUsername.Contains("\") Then HostUsername = HostName & "\" & HostUsername
             End If
 
             If MyPasswordID = "0" Or MyPasswordID = "" Then
                 MyPassword = Password.Text
-                NameValueCollection = RemoteConnectionType.ToString().ToLower() & "~" & HostName & "~" & RemoteConnectionPortNumber & "~" & RemoteConnectionParameters & "~~~" & HostUsername & "~" & Password.Text
+                NameValueCollection = RemoteConnectionType.ToLower() & "~" & HostName & "~" & RemoteConnectionPortNumber & "~" & RemoteConnectionParameters & "~~~" & HostUsername & "~" & Password.Text
             Else
-                Dim PasswordListID As String = Me.PasswordListID.Text.ToString()
+                Dim PasswordListID As String = Me.PasswordListID.Text
                 Dim MyDatatable As New DataTable
 
                 Dim arrPasswordRetrieval(1) As String
@@ -92,14 +92,14 @@ Implements System.Web.SessionState.IRequiresSessionState
                     HostUsername = dr("UserName").ToString()
 
                     If RemoteConnectionType = "RDP" Then
-                        If dr("ADDomainNetBIOS").ToString() <> "" Then If Not HostUsername.Contains("@") Then If Not HostUsername.ToString().Contains("\") Then HostUsername = dr("ADDomainNetBIOS").ToString() & "\" & HostUsername
+                        If dr("ADDomainNetBIOS").ToString() <> "" Then If Not HostUsername.Contains("@") Then If Not HostUsername.Contains("\") Then HostUsername = dr("ADDomainNetBIOS").ToString() & "\" & HostUsername
                     End If
 
                 Next
 
                 MyDatatable.Dispose()
 
-                NameValueCollection = RemoteConnectionType.ToString().ToLower() & "~" & HostName & "~" & RemoteConnectionPortNumber & "~" & RemoteConnectionParameters & "~~~" & HostUsername & "~" & MyPassword
+                NameValueCollection = RemoteConnectionType.ToLower() & "~" & HostName & "~" & RemoteConnectionPortNumber & "~" & RemoteConnectionParameters & "~~~" & HostUsername & "~" & MyPassword
             End If
 
             ' Note: We need to supply the Browser based Launch URL, important to supply the Protocol
@@ -109,7 +109,7 @@ Implements System.Web.SessionState.IRequiresSessionState
             If Request.QueryString("BrowserBased") = "True" Then
                 SetRemoteSessionLaunchParamaters(RemoteConnectionType, HostName, RemoteConnectionPortNumber, HostUsername, MyPassword)
                 Dim NewWindow As String = "Close_WebWindow();"
-                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", NewWindow.ToString(), True)
+                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", NewWindow, True)
             Else
                 Dim ClientScriptString As String = "openConnection('" & HttpUtility.JavaScriptStringEncode(EncryptedNameValueCollection) & "','" & HttpUtility.JavaScriptStringEncode(width) & "','" & HttpUtility.JavaScriptStringEncode(height) & "','" & HttpUtility.JavaScriptStringEncode(top) & "','" & HttpUtility.JavaScriptStringEncode(left) & "');"
 
@@ -123,7 +123,7 @@ Implements System.Web.SessionState.IRequiresSessionState
 
                 Passwordstate.Audit.AddHostAuditing("Remote Session Connection", Comment, Nothing, Nothing, HostID)
 
-                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", ClientScriptString.ToString(), True)
+                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", ClientScriptString, True)
             End If
         End If
 
