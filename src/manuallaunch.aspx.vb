@@ -56,7 +56,6 @@ Implements System.Web.SessionState.IRequiresSessionState
             Dim EncryptedNameValueCollection As String = ""
 
             Dim HostID As String = Request.QueryString("HostID")
-            Dim Title As String = ""
             Dim HostName As String = Request.QueryString("HostName")
             Dim AMLTitle As String = Request.QueryString("Title")
 
@@ -79,7 +78,7 @@ Implements System.Web.SessionState.IRequiresSessionState
                 NameValueCollection = RemoteConnectionType.ToLower() & "~" & HostName & "~" & RemoteConnectionPortNumber & "~" & RemoteConnectionParameters & "~~~" & HostUsername & "~" & Password.Text
             Else
                 Dim PasswordListID As String = Me.PasswordListID.Text
-                Dim MyDatatable As New DataTable
+                Dim MyDatatable As DataTable
 
                 Dim arrPasswordRetrieval(1) As String
                 arrPasswordRetrieval(0) = PasswordListID
@@ -108,8 +107,7 @@ Implements System.Web.SessionState.IRequiresSessionState
 
             If Request.QueryString("BrowserBased") = "True" Then
                 SetRemoteSessionLaunchParamaters(RemoteConnectionType, HostName, RemoteConnectionPortNumber, HostUsername, MyPassword)
-                Dim NewWindow As String = "Close_WebWindow();"
-                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", NewWindow, True)
+                ScriptManager.RegisterStartupScript(Page, Me.GetType(), "OpenWindow", "Close_WebWindow();", True)
             Else
                 Dim ClientScriptString As String = "openConnection('" & HttpUtility.JavaScriptStringEncode(EncryptedNameValueCollection) & "','" & HttpUtility.JavaScriptStringEncode(width) & "','" & HttpUtility.JavaScriptStringEncode(height) & "','" & HttpUtility.JavaScriptStringEncode(top) & "','" & HttpUtility.JavaScriptStringEncode(left) & "');"
 
@@ -132,8 +130,6 @@ Implements System.Web.SessionState.IRequiresSessionState
     Sub SetRemoteSessionLaunchParamaters(ByVal RemoteConnectionType As String, ByVal HostName As String, ByVal RemoteConnectionPortNumber As String, ByVal MyUserName As String, ByVal MyPassword As String)
         Dim HostID As String = Request.QueryString("HostID")
         Dim Title As String = Request.QueryString("Title")
-        Dim AsyncParameters As String = ""
-        Dim ReturnURL As String = ""
         Dim NameValueCollectionJSONString As String = ""
         Dim Comment As String = ""
 
