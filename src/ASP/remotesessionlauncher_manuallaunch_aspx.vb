@@ -168,9 +168,9 @@ Namespace ASP
             ' Each field is HTML-encoded before it sits between the static strings, so quotes and
             ' angle brackets show as text. This matters most for the image file name, which lands
             ' inside an attribute value.
-            target.SetDataBoundString(0, Convert.ToString(System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "ImageFileName")), System.Globalization.CultureInfo.CurrentCulture))
-            target.SetDataBoundString(1, Convert.ToString(System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "TreePathUserName")), System.Globalization.CultureInfo.CurrentCulture))
-            target.SetDataBoundString(2, Convert.ToString(System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "Title")), System.Globalization.CultureInfo.CurrentCulture))
+            target.SetDataBoundString(0, System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "ImageFileName")))
+            target.SetDataBoundString(1, System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "TreePathUserName")))
+            target.SetDataBoundString(2, System.Web.HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "Title")))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -469,7 +469,7 @@ Namespace ASP
             ' when a control asks for it.
             __ctrl.ViewStateEncryptionMode = System.Web.UI.ViewStateEncryptionMode.Always
             ' The culture is set before any control is built. Later formatting, such as the
-            ' CurrentCulture conversions in data binding, depends on it.
+            ' conversion of bound values to text in data binding, depends on it.
             InitializeCulture()
             Dim pageHead As HtmlHead
             Dim pageForm As HtmlForm
