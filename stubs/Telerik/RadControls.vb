@@ -81,7 +81,7 @@ Namespace Telerik.Web.UI
             writer.AddAttribute("type", "text")
             writer.AddAttribute("id", ClientID)
             writer.AddAttribute("name", UniqueID)
-            writer.AddAttribute("value", Convert.ToString(Text), True)
+            writer.AddAttribute("value", Text, True)
             writer.AddStyleAttribute("width", Width.ToString())
             If EnableDirectionDetection Then writer.AddAttribute("dir", "auto")
             writer.AddAttribute("onkeydown", "if (event.keyCode == 13) { " & Page.ClientScript.GetPostBackEventReference(Me, "") & "; return false; }", True)
